@@ -183,6 +183,27 @@ Partial Public Class Main
 
     End Sub
 
+    '尺度を設定する（Zはそのまま）
+    Private Sub SetScale()
+        Dim pScale As Point3d = MSApp.ActiveSettings.Scale
+
+        ' An emptied box is refilled first, since every caller parses the box afterwards.
+        If txtScaleX.Text.Length = 0 Then txtScaleX.Text = LastScale.ToString
+        If txtScaleY.Text.Length = 0 Then txtScaleY.Text = LastScale.ToString
+
+        pScale.X = Double.Parse(txtScaleX.Text)
+        pScale.Y = Double.Parse(txtScaleY.Text)
+        MSApp.ActiveSettings.Scale = pScale
+
+    End Sub
+
+    'X尺度とY尺度を同じ値にする
+    Private Sub SetScale(ByVal value As String)
+        txtScaleX.Text = value
+        txtScaleY.Text = value
+        SetScale()
+    End Sub
+
 #End Region
 
 
