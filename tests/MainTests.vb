@@ -52,4 +52,10 @@ Public Class MainTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HelpsManualIsInTheProgramsFolder()
+        Dim folder = IO.Path.GetDirectoryName(GetType(Main).Assembly.Location)
+        Assert.True(IO.File.Exists(IO.Path.Combine(folder, "Torisetsu.pdf")))
+    End Sub
+
 End Class
