@@ -16,6 +16,54 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub AngleBoxSetsTheCadsAngleAndActivationRereadsIt()
+        Using f = Cad.Shown("angle 0", "accuracy 2")
+            Dim dgn As New MicroStationDGN.Application
+            f.nudAngle.Value = 30
+            Assert.Equal(30, Cad.Degrees(dgn))
+            f.nudAngle.Value = 0
+            f.nudAngle.DownButton()
+            Assert.Equal(345D, f.nudAngle.Value)
+            Assert.Equal(345, Cad.Degrees(dgn))
+            f.btnAngle0.PerformClick()
+            Assert.Equal(0, Cad.Degrees(dgn))
+            dgn.ActiveSettings.Angle = Math.PI / 2
+            Cad.Raise(f, "OnActivated", EventArgs.Empty)
+            Assert.Equal(90D, f.nudAngle.Value)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("tsiAllLevelOn", "level A on|level B on|level C on|")>
+    <InlineData("tsiAllLevelOff", "level A off|level B on|level C off|")>
+    Public Sub LevelButtonsSetTheLevelsAndRedraw(button As String, shown As String)
+        Using f = Cad.Shown("level A off", "level B active off", "level C")
+            Dim output = Cad.Output(Sub() f.ToolStrip1.Items(button).PerformClick())
+            Assert.Equal(shown, output.Replace(Environment.NewLine, "|"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineAngleToolSetsThePickedLinesAngle()
+        Using f = Cad.Shown("accuracy 2", "line 0,0 10,10", "pick 5,5")
+            Dim output = Cad.Output(Sub() f.tsiAngleLine.PerformClick())
+            Assert.Equal(45, Cad.Degrees(New MicroStationDGN.Application))
+            Assert.Contains("prompt: 角度 = 45°", output)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WindowOpensWhereItWasMoved()
+        Using f = Cad.Shown("angle 0")
+            f.Location = New Point(120, 80)
+        End Using
+        Assert.Equal(New Point(120, 80), Global.PD_EasyTools.My.MySettings.Default.MainLocation)
+        Using f = Cad.Shown("angle 0")
+            Assert.Equal(New Point(120, 80), f.Location)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScaleXOnEnterSetsXAlone()
         Using f = Cad.Shown("scale 1 3 5")
             f.txtScaleX.Text = "2"

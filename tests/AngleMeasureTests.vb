@@ -1,0 +1,29 @@
+Imports Xunit
+
+Public Class AngleMeasureTests
+
+    <Theory>
+    <InlineData("linestring 0,0 10,0 10,10", "10,5", 90)>
+    <InlineData("shape 0,0 10,0 0,10", "5,5", 135)>
+    <InlineData("complexstring 0,0 10,0 | 10,0 20,10", "15,5", 45)>
+    <InlineData("complexshape 0,0 10,0 | 10,0 10,10 | 10,10 0,0", "5,5", 45)>
+    <InlineData("multiline 0,10 10,0", "5,5", 135)>
+    <InlineData("line 0,0 10,0", "5,0", 0)>
+    <InlineData("line 0,0 3,1", "1.5,0.5", 18.43)>
+    Public Sub PickedSegmentsAngleBecomesTheActiveAngle(element As String, pick As String, angle As Double)
+        Dim dgn = Cad.Session("accuracy 2", element, "pick " & pick)
+        Dim output = Cad.Output(Sub() Call New FUAngleMeasure(dgn).StartMeasure())
+        Assert.Equal(angle, Cad.Degrees(dgn))
+        Assert.Contains("prompt: 角度 = " & angle & "°", output)
+    End Sub
+
+    <Fact>
+    Public Sub MissLocatesAgainAndResetEndsTheCommand()
+        Dim dgn = Cad.Session("accuracy 0", "line 0,0 0,10", "pick 50,50", "pick 0,5")
+        Dim output = Cad.Output(Sub() Call New FUAngleMeasure(dgn).StartMeasure())
+        Assert.Equal(90, Cad.Degrees(dgn))
+        Assert.Equal(2, output.Split({"command: 線分の角度取得"}, StringSplitOptions.None).Length - 1)
+        Assert.EndsWith("command: default" & Environment.NewLine, output)
+    End Sub
+
+End Class
