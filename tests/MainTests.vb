@@ -64,12 +64,16 @@ Public Class MainTests
     End Sub
 
     <Fact>
-    Public Sub ScaleXOnEnterSetsXAlone()
+    Public Sub ScaleBoxOnEnterSetsItsAxisAndAnEmptiedBoxGetsTheLastValue()
         Using f = Cad.Shown("scale 1 3 5")
+            Dim dgn As New MicroStationDGN.Application
             f.txtScaleX.Text = "2"
             Cad.Raise(f.txtScaleX, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-            Dim scale = New MicroStationDGN.Application().ActiveSettings.Scale
-            Assert.Equal({2.0, 3.0, 5.0}, {scale.X, scale.Y, scale.Z})
+            Assert.Equal({2.0, 3.0, 5.0}, {dgn.ActiveSettings.Scale.X, dgn.ActiveSettings.Scale.Y, dgn.ActiveSettings.Scale.Z})
+            f.txtScaleY.Text = ""
+            Cad.Raise(f.txtScaleY, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.Equal("2", f.txtScaleY.Text)
+            Assert.Equal(2.0, dgn.ActiveSettings.Scale.Y)
         End Using
     End Sub
 
@@ -85,18 +89,6 @@ Public Class MainTests
             Cad.Raise(f.txtScaleY, "OnLeave", EventArgs.Empty)
             Assert.Equal({4.0, 4.0}, {dgn.ActiveSettings.Scale.X, dgn.ActiveSettings.Scale.Y})
             Assert.Equal("4", f.txtScaleX.Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub EmptiedScaleBoxIsRefilledWithTheLastValue()
-        Using f = Cad.Shown("scale 1 3 5")
-            f.txtScaleX.Text = "2"
-            Cad.Raise(f.txtScaleX, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-            f.txtScaleY.Text = ""
-            Cad.Raise(f.txtScaleY, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-            Assert.Equal("2", f.txtScaleY.Text)
-            Assert.Equal(2.0, New MicroStationDGN.Application().ActiveSettings.Scale.Y)
         End Using
     End Sub
 
