@@ -73,6 +73,11 @@ Public Class Application
         Return DirectCast(_Element.Create(MsdElementType.msdElementTypeLineString, Vertices), LineElement)
     End Function
 
+    Private Shared ReadOnly ElementTypes As New Dictionary(Of String, MsdElementType) From {
+        {"line", MsdElementType.msdElementTypeLine}, {"linestring", MsdElementType.msdElementTypeLineString},
+        {"shape", MsdElementType.msdElementTypeShape}, {"multiline", MsdElementType.msdElementTypeMultiLine},
+        {"complexstring", MsdElementType.msdElementTypeComplexString}, {"complexshape", MsdElementType.msdElementTypeComplexShape}}
+
     Private Shared Function Read(ByVal path As String) As Session
         Dim s As New Session
         For Each line As String In IO.File.ReadAllLines(path)
@@ -94,12 +99,9 @@ Public Class Application
                     For Each part As String In String.Join(" ", words, 1, words.Length - 1).Split("|"c)
                         parts.Add(_Element.Create(MsdElementType.msdElementTypeLineString, Vertices(part.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries), 0)))
                     Next
-                    Dim type As MsdElementType = If(words(0) = "complexstring", MsdElementType.msdElementTypeComplexString, MsdElementType.msdElementTypeComplexShape)
-                    s.ActiveDesignFile.Elements.Add(_Element.Create(type, Nothing, parts))
+                    s.ActiveDesignFile.Elements.Add(_Element.Create(ElementTypes(words(0)), Nothing, parts))
                 Case "line", "linestring", "shape", "multiline"
-                    Dim types As MsdElementType() = {MsdElementType.msdElementTypeLine, MsdElementType.msdElementTypeLineString, MsdElementType.msdElementTypeShape, MsdElementType.msdElementTypeMultiLine}
-                    Dim type As MsdElementType = types(Array.IndexOf(New String() {"line", "linestring", "shape", "multiline"}, words(0)))
-                    s.ActiveDesignFile.Elements.Add(_Element.Create(type, Vertices(words, 1)))
+                    s.ActiveDesignFile.Elements.Add(_Element.Create(ElementTypes(words(0)), Vertices(words, 1)))
                 Case Else
                     Throw New FormatException(path & ": " & line)
             End Select
@@ -120,10 +122,6 @@ Public Class Application
     Private Shared Function Number(ByVal text As String) As Double
         Return Double.Parse(text, CultureInfo.InvariantCulture)
     End Function
-
-    Friend Shared Function Degrees(ByVal radians As Double) As String
-        Return Math.Round(radians * 180 / Math.PI, 10).ToString(CultureInfo.InvariantCulture)
-    End Function
 End Class
 
 Public Class Settings
@@ -140,7 +138,7 @@ Public Class Settings
         End Get
         Set(ByVal value As Double)
             Radians = value
-            Console.WriteLine("angle " & Application.Degrees(value))
+            Console.WriteLine("angle " & Math.Round(value * 180 / Math.PI, 10).ToString(CultureInfo.InvariantCulture))
         End Set
     End Property
 
