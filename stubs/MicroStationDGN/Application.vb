@@ -97,7 +97,12 @@ Public Class Application
                 Case "complexstring", "complexshape"
                     Dim parts As New List(Of _Element)
                     For Each part As String In String.Join(" ", words, 1, words.Length - 1).Split("|"c)
-                        parts.Add(_Element.Create(MsdElementType.msdElementTypeLineString, Vertices(part.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries), 0)))
+                        Dim partWords As String() = part.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        If partWords(0) = "arc" Then
+                            parts.Add(_Element.Create(MsdElementType.msdElementTypeArc, Vertices(partWords, 1)))
+                        Else
+                            parts.Add(_Element.Create(MsdElementType.msdElementTypeLineString, Vertices(partWords, 0)))
+                        End If
                     Next
                     s.ActiveDesignFile.Elements.Add(_Element.Create(ElementTypes(words(0)), Nothing, parts))
                 Case "line", "linestring", "shape", "multiline"

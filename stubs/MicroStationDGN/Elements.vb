@@ -12,6 +12,7 @@ Public Enum MsdElementType
     msdElementTypeShape = 6
     msdElementTypeComplexString = 12
     msdElementTypeComplexShape = 14
+    msdElementTypeArc = 16
     msdElementTypeMultiLine = 36
 End Enum
 
@@ -37,6 +38,9 @@ Public Class _Element
                 Parts = New List(Of _Element) From {Create(MsdElementType.msdElementTypeLineString, Vertices)}
             Case MsdElementType.msdElementTypeComplexString
                 e = New ComplexStringElement
+            Case MsdElementType.msdElementTypeArc
+                ' An arc, as the polyline through the points given for it.
+                e = New _Element
             Case Else
                 e = New ComplexShapeElement
         End Select
