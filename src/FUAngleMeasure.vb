@@ -46,6 +46,13 @@ Public Class FUAngleMeasure
                 Point3ds = Me.GetClose2Point(Element.AsLineElement, cPoint)
         End Select
 
+        ' A complex element with a part that is not a line, such as an arc, has no segment to
+        ' measure, so it is not accepted.
+        If Point3ds Is Nothing Then
+            Accepted = False
+            Exit Sub
+        End If
+
         ' Swapping so point 0 has the higher-or-equal Y keeps the Y difference in GetAngle at zero
         ' or above. The result then lies in 0–180° whatever the vertex order. Example: (0,0)-(1,1)
         ' becomes (1,1)-(0,0), giving 45°.
@@ -104,6 +111,9 @@ Public Class FUAngleMeasure
         fDist = 0.0
         VerticesCount = 0
         inDist = 0.0
+
+        ' A complex element that could not be made into one line comes here as Nothing.
+        If lElem Is Nothing Then Return Nothing
 
         ' The pick's distance along the element is compared with each vertex's distance along it.
         mDist = lElem.DistanceAtPoint(Point)

@@ -17,6 +17,16 @@ Public Class AngleMeasureTests
         Assert.Contains("prompt: 角度 = " & angle & "°", output)
     End Sub
 
+    <Theory>
+    <InlineData("complexstring 20,0 30,0 | arc 30,0 33,1 35,5")>
+    <InlineData("complexshape 20,0 30,0 | arc 30,0 32,5 30,10 | 30,10 20,0")>
+    Public Sub ComplexElementWithAnArcIsNotAccepted(element As String)
+        Dim dgn = Cad.Session("accuracy 0", "angle 30", element, "line 0,0 0,10", "pick 25,0", "pick 0,5")
+        Dim output = Cad.Output(Sub() Call New FUAngleMeasure(dgn).StartMeasure())
+        Assert.Equal(90, Cad.Degrees(dgn))
+        Assert.Equal(1, output.Split({"prompt: 角度 ="}, StringSplitOptions.None).Length - 1)
+    End Sub
+
     <Fact>
     Public Sub MissLocatesAgainAndResetEndsTheCommand()
         Dim dgn = Cad.Session("accuracy 0", "line 0,0 0,10", "pick 50,50", "pick 0,5")
