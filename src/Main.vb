@@ -187,9 +187,10 @@ Partial Public Class Main
     Private Sub SetScale()
         Dim pScale As Point3d = MSApp.ActiveSettings.Scale
 
-        ' An emptied box is refilled first, since every caller parses the box afterwards.
-        If txtScaleX.Text.Length = 0 Then txtScaleX.Text = LastScale.ToString
-        If txtScaleY.Text.Length = 0 Then txtScaleY.Text = LastScale.ToString
+        ' A box that is empty or holds no number is refilled first, since every caller parses the
+        ' box afterwards.
+        If Not Double.TryParse(txtScaleX.Text, pScale.X) Then txtScaleX.Text = LastScale.ToString
+        If Not Double.TryParse(txtScaleY.Text, pScale.Y) Then txtScaleY.Text = LastScale.ToString
 
         pScale.X = Double.Parse(txtScaleX.Text)
         pScale.Y = Double.Parse(txtScaleY.Text)
@@ -232,6 +233,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub txtScaleX_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtScaleX.KeyDown
+        Dim value As Double
         If e.KeyCode = Keys.Enter Then
             If chkAllScale.Checked = False Then
                 SetScale()
@@ -241,16 +243,19 @@ Partial Public Class Main
         End If
         ' This check runs on every key, not only Enter.
         If ChangeFlag = True Then
-            ' Empty text is refilled from LastScale before it is parsed.
+            ' Empty text is refilled from LastScale and selected, so the key pressed replaces it.
+            ' Text that is not a number yet, such as a lone minus sign, leaves LastScale as it is.
             If txtScaleX.Text.ToString.Length = 0 Then
                 txtScaleX.Text = LastScale.ToString
+                txtScaleX.SelectAll()
             End If
-            LastScale = Double.Parse(txtScaleX.Text)
+            If Double.TryParse(txtScaleX.Text, value) Then LastScale = value
             ChangeFlag = False
         End If
     End Sub
 
     Private Sub txtScaleY_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtScaleY.KeyDown
+        Dim value As Double
         If e.KeyCode = Keys.Enter Then
             If chkAllScale.Checked = False Then
                 SetScale()
@@ -261,8 +266,9 @@ Partial Public Class Main
         If ChangeFlag = True Then
             If txtScaleY.Text.ToString.Length = 0 Then
                 txtScaleY.Text = LastScale.ToString
+                txtScaleY.SelectAll()
             End If
-            LastScale = Double.Parse(txtScaleY.Text)
+            If Double.TryParse(txtScaleY.Text, value) Then LastScale = value
             ChangeFlag = False
         End If
     End Sub

@@ -78,6 +78,22 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub ScaleBoxTextThatIsNoNumberKeepsTheLastValue()
+        Using f = Cad.Shown("scale 1 3 5")
+            Dim dgn As New MicroStationDGN.Application
+            For Each box In {f.txtScaleX, f.txtScaleY}
+                box.Text = "-"
+                Cad.Raise(box, "OnKeyDown", New KeyEventArgs(Keys.D2))
+                Assert.Equal("-", box.Text)
+                box.Text = "abc"
+                Cad.Raise(box, "OnLeave", EventArgs.Empty)
+                Assert.Equal("1", box.Text)
+            Next
+            Assert.Equal({1.0, 1.0}, {dgn.ActiveSettings.Scale.X, dgn.ActiveSettings.Scale.Y})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScaleLockSetsBothAxes()
         Using f = Cad.Shown("scale 1 3 5")
             Dim dgn As New MicroStationDGN.Application
