@@ -138,8 +138,8 @@ Public Class FUAngleMeasure
             ReturnArray(1) = lElem.Vertex(prevIndex - 1)
             inDist = lElem.DistanceAtPoint(ReturnArray(1))
             ' The following vertex is used when the chosen vertex lies before the pick or the
-            ' earlier one lies past it.
-            If fDist < mDist Or inDist > mDist Then
+            ' earlier one lies at or past it, as a complex string's repeated joint vertex does.
+            If fDist < mDist Or inDist >= mDist Then
                 ReturnArray(1) = lElem.Vertex(prevIndex + 1)
             End If
         End If

@@ -6,6 +6,7 @@ Public Class AngleMeasureTests
     <InlineData("linestring 0,0 10,0 10,10", "10,5", 90)>
     <InlineData("shape 0,0 10,0 0,10", "5,5", 135)>
     <InlineData("complexstring 0,0 10,0 | 10,0 20,10", "15,5", 45)>
+    <InlineData("complexstring 0,0 10,10 | 10,10 10,20", "10,10", 90)>
     <InlineData("complexshape 0,0 10,0 | 10,0 10,10 | 10,10 0,0", "5,5", 45)>
     <InlineData("multiline 0,10 10,0", "5,5", 135)>
     <InlineData("line 0,0 10,0", "5,0", 0)>
