@@ -186,11 +186,12 @@ Partial Public Class Main
     '尺度を設定する（Zはそのまま）
     Private Sub SetScale()
         Dim pScale As Point3d = MSApp.ActiveSettings.Scale
+        Dim value As Double
 
         ' A box that is empty or holds no number is refilled first, since every caller parses the
         ' box afterwards.
-        If Not Double.TryParse(txtScaleX.Text, pScale.X) Then txtScaleX.Text = LastScale.ToString
-        If Not Double.TryParse(txtScaleY.Text, pScale.Y) Then txtScaleY.Text = LastScale.ToString
+        If Not Double.TryParse(txtScaleX.Text, value) Then txtScaleX.Text = LastScale.ToString
+        If Not Double.TryParse(txtScaleY.Text, value) Then txtScaleY.Text = LastScale.ToString
 
         pScale.X = Double.Parse(txtScaleX.Text)
         pScale.Y = Double.Parse(txtScaleY.Text)
