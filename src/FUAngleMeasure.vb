@@ -224,14 +224,14 @@ Public Class FUAngleMeasure
         Return MSApp.CreateLineElement1(Nothing, VertexArray)
 
     End Function
-    Public Function AsComplexShape2Line(ByVal cString As ComplexShapeElement) As LineElement
+    Public Function AsComplexShape2Line(ByVal cShape As ComplexShapeElement) As LineElement
         Dim i As Integer, ArrayIndex As Integer
         Dim cEnum As ElementEnumerator
         Dim VertexArray(0) As Point3d
         Dim PArr() As Point3d
         ArrayIndex = 0
         i = 0
-        cEnum = cString.Drop
+        cEnum = cShape.Drop
         While cEnum.MoveNext
             If Not cEnum.Current.IsLineElement = True Then Return Nothing
             PArr = cEnum.Current.AsLineElement.GetVertices
