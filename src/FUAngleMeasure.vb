@@ -3,7 +3,6 @@ Public Class FUAngleMeasure
     Implements ILocateCommandEvents
     Private MSApp As Application
     Public Sub New(ByVal argMSApp As Application)
-        MyBase.New()
         MSApp = argMSApp
     End Sub
 #Region "AngleMeasure"
@@ -24,9 +23,8 @@ Public Class FUAngleMeasure
     Public Sub LocateFilter(ByVal Element As _Element, ByRef Point As Point3d, ByRef Accepted As Boolean) Implements ILocateCommandEvents.LocateFilter
         Dim fAngle As Double = 0.0
         Dim cPoint As Point3d
-        Dim Point3ds(2) As Point3d
+        Dim Point3ds() As Point3d
 
-        fAngle = 0.0
         ' Measures against the locate hit point, not the Point argument.
         cPoint = Me.MSApp.CommandState.GetHitPoint
 
@@ -104,13 +102,8 @@ Public Class FUAngleMeasure
         Dim i As Integer
         Dim mDist As Double = 0.0, fDist As Double = 0.0
         Dim inDist As Double
-        Dim prevIndex As Integer = 0, modIndex As Integer = 0, VerticesCount As Integer = 0
+        Dim prevIndex As Integer = 0, VerticesCount As Integer = 0
         Dim ReturnArray(2) As Point3d
-
-        mDist = 0.0
-        fDist = 0.0
-        VerticesCount = 0
-        inDist = 0.0
 
         ' A complex element that could not be made into one line comes here as Nothing.
         If lElem Is Nothing Then Return Nothing
@@ -148,25 +141,19 @@ Public Class FUAngleMeasure
 
     End Function
     Private Function GetClose2Point(ByVal sElem As ShapeElement, ByVal Point As Point3d) As Point3d()
-        Dim Point3ds(2) As Point3d
         Dim lElem As LineElement
         lElem = MSApp.CreateLineElement1(Nothing, sElem.GetVertices)
-        Point3ds = Me.GetClose2Point(lElem, Point)
-        Return Point3ds
+        Return Me.GetClose2Point(lElem, Point)
     End Function
     Private Function GetClose2Point(ByVal cString As ComplexStringElement, ByVal Point As Point3d) As Point3d()
-        Dim Point3ds(2) As Point3d
         Dim cElem As LineElement
         cElem = Me.AsComplexString2Line(cString)
-        Point3ds = Me.GetClose2Point(cElem, Point)
-        Return Point3ds
+        Return Me.GetClose2Point(cElem, Point)
     End Function
     Private Function GetClose2Point(ByVal cShape As ComplexShapeElement, ByVal Point As Point3d) As Point3d()
-        Dim Point3ds(2) As Point3d
         Dim cElem As LineElement
         cElem = Me.AsComplexShape2Line(cShape)
-        Point3ds = Me.GetClose2Point(cElem, Point)
-        Return Point3ds
+        Return Me.GetClose2Point(cElem, Point)
     End Function
 
     Private Function GetLineFromMulti(ByVal mElem As MultiLineElement) As _Element
@@ -207,8 +194,6 @@ Public Class FUAngleMeasure
         ' the end. Example: parts of 2 and 3 give 6 slots, 5 used, trimmed to 5.
         Dim VertexArray(0) As Point3d
         Dim PArr() As Point3d
-        ArrayIndex = 0
-        i = 0
         cEnum = cString.Drop
         While cEnum.MoveNext
             ' Any component that is not a line element makes the whole conversion return Nothing.
@@ -229,8 +214,6 @@ Public Class FUAngleMeasure
         Dim cEnum As ElementEnumerator
         Dim VertexArray(0) As Point3d
         Dim PArr() As Point3d
-        ArrayIndex = 0
-        i = 0
         cEnum = cShape.Drop
         While cEnum.MoveNext
             If Not cEnum.Current.IsLineElement = True Then Return Nothing
