@@ -31,9 +31,6 @@ Partial Public Class Main
     'Bentley CADが起動しているか確認
     Private Sub LoadApplication()
 
-        ' 処理を宣言する
-        Dim iCnt As Integer = 0
-
         MSApp = New MicroStationDGN.Application
 
         ' A hidden instance has no session to work on, so it is quit before the program ends.
@@ -101,11 +98,11 @@ Partial Public Class Main
         ' The minimum of -15 lets spinning down from 0 wrap to 345. Setting Value here raises
         ' ValueChanged again, and that second pass writes the positive angle.
         If nudAngle.Value < 0 Then
-            nudAngle.Value += CDec(360)
+            nudAngle.Value += 360
         End If
 
         '角度を変更する
-        MSApp.ActiveSettings.Angle = Math.PI / 180 * Convert.ToDouble(nudAngle.Value)
+        MSApp.ActiveSettings.Angle = Math.PI / 180 * nudAngle.Value
 
     End Sub
 
@@ -246,7 +243,7 @@ Partial Public Class Main
         If ChangeFlag = True Then
             ' Empty text is refilled from LastScale and selected, so the key pressed replaces it.
             ' Text that is not a number yet, such as a lone minus sign, leaves LastScale as it is.
-            If txtScaleX.Text.ToString.Length = 0 Then
+            If txtScaleX.Text.Length = 0 Then
                 txtScaleX.Text = LastScale.ToString
                 txtScaleX.SelectAll()
             End If
@@ -265,7 +262,7 @@ Partial Public Class Main
             End If
         End If
         If ChangeFlag = True Then
-            If txtScaleY.Text.ToString.Length = 0 Then
+            If txtScaleY.Text.Length = 0 Then
                 txtScaleY.Text = LastScale.ToString
                 txtScaleY.SelectAll()
             End If
