@@ -271,7 +271,7 @@ Partial Public Class Main
         End If
     End Sub
 
-    Private Sub txtScaleX_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtScaleX.TextChanged, txtScaleY.TextChanged
+    Private Sub txtScale_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtScaleX.TextChanged, txtScaleY.TextChanged
         ChangeFlag = True
     End Sub
 
@@ -288,9 +288,9 @@ Partial Public Class Main
     End Sub
 
     Private Sub tsiAngleLine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsiAngleLine.Click
-        Dim cls As FUAngleMeasure
-        cls = New FUAngleMeasure(MSApp)
-        cls.StartMeasure()
+        Dim angleMeasure As FUAngleMeasure
+        angleMeasure = New FUAngleMeasure(MSApp)
+        angleMeasure.StartMeasure()
     End Sub
 
     Private Sub Main_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
